@@ -1,0 +1,43 @@
+Option Strict On
+
+''' <summary>
+''' Serializable list of CRes in insertion order. Remove shifts later items down one index. An index
+''' outside 0 to Count - 1 throws ArgumentOutOfRangeException.
+''' </summary>
+<Serializable()> Public Class ColRes
+    Implements System.Collections.IEnumerable
+    Private m_col As ArrayList
+
+
+    Public Sub New()
+        m_col = New ArrayList
+    End Sub
+    Public Sub Add(ByVal cn As CRes)
+        Me.m_col.Add(cn)
+    End Sub
+
+    Public Sub Remove(ByVal index As Integer)
+        Me.m_col.RemoveAt(index)
+    End Sub
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return Me.m_col.Count
+        End Get
+    End Property
+
+    Public Sub RemoveAll()
+        Me.m_col.Clear()
+    End Sub
+
+    Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
+        Return Me.m_col.GetEnumerator
+    End Function
+
+    Default Public ReadOnly Property Item(ByVal index As Integer) As CRes
+        Get
+            Return CType(Me.m_col.Item(index), CRes)
+        End Get
+    End Property
+
+End Class
