@@ -102,14 +102,15 @@ Module MEvolPro
         Dim var_name() = var_str.Split(",")
         Dim var_val() = val_str.Split(",")
         Dim i As Integer
+        Dim ep As New ExpressionParser
         For i = 0 To var_name.Length - 1
             var_table.Add(var_name(i), var_val(i))
+            ep.Values.Add(var_name(i), var_val(i))
         Next
-        Dim ep As New ExpressionParser
         expression = str1
 
-        'The use of hashtable enables to override default values for constants like PI
-        EvaluateExpr = CSng(ep.Parse(expression, var_table))
+        'The values given enable to override default values for constants like PI
+        EvaluateExpr = CSng(ep.Parse(expression))
         Exit Function
 err_punt:
         EvaluateExpr = -999999
