@@ -95,7 +95,8 @@ Flag:
 
         myobj = mmline(0)
         xx3 = myobj.Split(","c)
-        myGrid.Cols.Count = xx3.Length
+        ' A constraint row is split into columns 0 to 2, which two variables alone do not give.
+        myGrid.Cols.Count = Math.Max(xx3.Length, 3)
         myGrid.Rows.Count = pp
 
         For i = 0 To pp - 1

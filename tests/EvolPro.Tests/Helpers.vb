@@ -109,7 +109,12 @@ Module Ui
                                        o.btnOK.PerformClick()
                                    End Sub))
         main.mnuEditorTemplate.PerformClick()
-        Return CType(main.ActiveMdiChild, FGrid)
+        Return Newest(main)
+    End Function
+
+    ''' <summary>The data window opened last.</summary>
+    Public Function Newest(ByVal main As FMain) As FGrid
+        Return main.MdiChildren.OfType(Of FGrid).Last()
     End Function
 
     ''' <summary>Types text into a cell as a user does (F2, the text, Enter); False when no editor opens.</summary>
