@@ -80,7 +80,7 @@ Flag:
         Dim myGrid As New C1.Win.C1FlexGrid.C1FlexGrid
 
         Select Case pp
-            Case Is < 8
+            Case Is < 7
                 msgstr = "Insufficient number of data rows from the import file." & vbCrLf & _
                    "Minimum requirement: 1: Objective row " & vbCrLf & _
                            "                     2: Decision variables row " & vbCrLf & _

@@ -72,8 +72,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub DataImportRefusesEachProblemWithItsMessage()
         Dim cases = New Dictionary(Of String, String()) From {
-            {"Insufficient number of data rows", {"MINIMIZE,", "a,b", "0,0", "1,1", "a+b,", "50,", "0.1,"}},
-            {"Incorrect objective", {"LARGEST,", "a,b", "0,0", "1,1", "a+b,", "a<1,", "50,", "0.1,"}},
+            {"Insufficient number of data rows", {"MINIMIZE,", "a,b", "0,0", "1,1", "a+b,", "50,"}},
+            {"Incorrect objective", {"LARGEST,", "a,b", "0,0", "1,1", "a+b,", "50,", "0.1,"}},
             {"should start with a character a-z", {"MINIMIZE,", "a,2b", "0,0", "1,1", "a+b,", "a<1,", "50,", "0.1,"}},
             {"Upper-bounds should be grater", {"MINIMIZE,", "a,b", "0,5", "1,1", "a+b,", "a<1,", "50,", "0.1,"}},
             {"Equality constraint is not allowed", {"MINIMIZE,", "a,b", "0,0", "1,1", "a+b,", "a=1,", "50,", "0.1,"}},
