@@ -113,26 +113,26 @@ Public Class DataWindowTests
     End Sub
 
     <Fact>
-    Public Sub PrintPreviewShowsTheGridAndPrintGoesThroughThePrintDialog()
+    Public Sub PageSetupPreviewAndPrintGoThroughTheirDialogs()
         Run(Sub()
                 Dim frm As FGrid = NewData(MainWindow(), 2, 0, "MINIMIZE")
                 Dim shown As New List(Of String)
-                Answer(New Action(Of Form)(Sub(f)
-                                               shown.Add(f.GetType().Name & " " & f.Text)
-                                               f.Close()
-                                           End Sub),
-                       New Action(Of Form)(Sub(f)
-                                               shown.Add(f.GetType().Name & " " & f.Text)
-                                               f.Close()
-                                           End Sub))
-                frm.mnuPrintPV.PerformClick()
-                frm.mnuPrint.PerformClick()
-                Assert.Equal({"PrintPreviewDialog ", "DialogForm Print"}, shown)
+                Dim confirm As New Action(Of Form)(Sub(f)
+                                                       shown.Add(f.GetType().Name & " " & f.Text)
+                                                       f.Refresh()
+                                                       Dim buttons = f.Controls.OfType(Of Button)
+                                                       If buttons.Any() Then buttons.First(Function(b) b.Text = "OK" OrElse b.Text = "Print").PerformClick() Else f.Close()
+                                                   End Sub)
                 Dim doc = frm.grd.PrintParameters.PrintDocument
-                Dim pages As New Printing.PreviewPrintController
-                doc.PrintController = pages
-                doc.Print()
-                Assert.Single(pages.GetPreviewPageInfo())
+                Dim pages As Integer = 0
+                AddHandler doc.PrintPage, Sub() pages += 1
+                Answer(confirm, confirm, confirm)
+                frm.mnuPageSetup.PerformClick()
+                frm.mnuPrintPV.PerformClick()
+                Dim previewed As Integer = pages
+                frm.mnuPrint.PerformClick()
+                Assert.Equal({"DialogForm Page Setup", "PrintPreviewDialog ", "DialogForm Print"}, shown)
+                Assert.Equal({1, 2}, {previewed, pages})
             End Sub)
     End Sub
 End Class
