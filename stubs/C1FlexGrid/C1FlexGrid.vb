@@ -14,7 +14,7 @@ Namespace C1.Win.C1FlexGrid
         Private m_cells(,) As Object = New Object(-1, -1) {}
         Private m_cellStyles(,) As CellStyle = New CellStyle(-1, -1) {}
         Private m_widths() As Integer = New Integer() {}
-        Friend m_defaultWidth As Integer = 64
+        Private m_defaultWidth As Integer = 64
         Private m_columnInfo As String = ""
         Private ReadOnly m_rows As RowCollection
         Private ReadOnly m_cols As ColumnCollection
