@@ -117,14 +117,17 @@ Public Class DataWindowTests
         Run(Sub()
                 Dim frm As FGrid = NewData(MainWindow(), 2, 0, "MINIMIZE")
                 Dim shown As New List(Of String)
+                Dim pages As Integer = 0
                 Dim confirm As New Action(Of Form)(Sub(f)
                                                        shown.Add(f.GetType().Name & " " & f.Text)
-                                                       f.Refresh()
+                                                       Dim until As Date = Now.AddSeconds(10)
+                                                       While TypeOf f Is PrintPreviewDialog AndAlso pages = 0 AndAlso Now < until
+                                                           Application.DoEvents()
+                                                       End While
                                                        Dim buttons = f.Controls.OfType(Of Button)
                                                        If buttons.Any() Then buttons.First(Function(b) b.Text = "OK" OrElse b.Text = "Print").PerformClick() Else f.Close()
                                                    End Sub)
                 Dim doc = frm.grd.PrintParameters.PrintDocument
-                Dim pages As Integer = 0
                 AddHandler doc.PrintPage, Sub() pages += 1
                 Answer(confirm, confirm, confirm)
                 frm.mnuPageSetup.PerformClick()
