@@ -307,7 +307,7 @@ Partial Class FGrid
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Program Files\Microsoft Visual Studio .NET 2003\Common7\IDE\EvolProHelp.chm"
+        Me.HelpProvider1.HelpNamespace = Application.StartupPath & "\EvolProHelp.chm"
         '
         'FGrid
         '

@@ -56,10 +56,10 @@ Public Class FGrid
                 End If
             Next
         Next
-        ' Compared as grid values once the loop above has found every bound numeric. Equal bounds
+        ' Compared as numbers once the loop above has found every bound numeric. Equal bounds
         ' are allowed.
         For j = 1 To nn_dv
-            If Me.grd.Item(2, j) > Me.grd.Item(3, j) Then
+            If CSng(Me.grd.Item(2, j)) > CSng(Me.grd.Item(3, j)) Then
                 Return "Improper values for bounds."
             End If
         Next
@@ -126,10 +126,8 @@ Public Class FGrid
             ' improper.
             vstr = CStr(Me.grd.Item(j, 1)).Split(New Char() {">"c, "<"c, "="c, "<"c, "="c, ">"c, "="c})
             If vstr.Length <> 2 Then Return "Improper inequality in constraint(s)." & ControlChars.CrLf & "Check the syntax of constraints."
-            ' The operator is recovered by deleting the left and right sides from the full text.
-            ' For "2*a+b>10", removing "2*a+b" and then "10" leaves ">".
-            vnn = CStr(Me.grd.Item(j, 1)).Replace(vstr(0), "")
-            vnn = vnn.Replace(vstr(1), "")
+            ' The operator is the character after the left side. For "2*a+b>10" it is ">".
+            vnn = CStr(Me.grd.Item(j, 1)).Substring(vstr(0).Length, 1)
             If vnn.Trim = "=" Then Return "Equality constraint is not allowed." & ControlChars.CrLf & "Re-cast it using Abs function and appropriate tolerance."
             If MEvolPro.EvaluateExpr(vstr(0), val_str, var_str) = -999999 Then Return "There is a problem in evaluating a constraint." & ControlChars.CrLf & "Check the syntax of constraints."
             If Not IsNumeric(vstr(1)) Then Return "RHS of a constraint should be a numeric value."

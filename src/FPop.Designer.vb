@@ -51,7 +51,7 @@ Partial Class FPop
         '
         Me.btnCancel.Location = New System.Drawing.Point(117, 44)
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(68, 20)
+        Me.btnCancel.Size = New System.Drawing.Size(68, 24)
         Me.btnCancel.TabIndex = 2
         Me.btnCancel.Text = "Cancel"
         '
@@ -59,7 +59,7 @@ Partial Class FPop
         '
         Me.btnOK.Location = New System.Drawing.Point(40, 44)
         Me.btnOK.Name = "btnOK"
-        Me.btnOK.Size = New System.Drawing.Size(68, 20)
+        Me.btnOK.Size = New System.Drawing.Size(68, 24)
         Me.btnOK.TabIndex = 3
         Me.btnOK.Text = "OK"
         '

@@ -38,7 +38,7 @@ Partial Class Form1
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Program Files\Microsoft Visual Studio .NET 2003\Common7\IDE\EvolProHelp.chm"
+        Me.HelpProvider1.HelpNamespace = Application.StartupPath & "\EvolProHelp.chm"
         '
         'Form1
         '

@@ -79,7 +79,7 @@ Partial Public Class FOptions
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnCancel.Location = New System.Drawing.Point(196, 92)
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(60, 20)
+        Me.btnCancel.Size = New System.Drawing.Size(60, 24)
         Me.btnCancel.TabIndex = 4
         Me.btnCancel.Text = "Cancel"
         '
@@ -88,7 +88,7 @@ Partial Public Class FOptions
         Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(128, 92)
         Me.btnOK.Name = "btnOK"
-        Me.btnOK.Size = New System.Drawing.Size(60, 20)
+        Me.btnOK.Size = New System.Drawing.Size(60, 24)
         Me.btnOK.TabIndex = 5
         Me.btnOK.Text = "OK"
         '

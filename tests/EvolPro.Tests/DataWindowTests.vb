@@ -38,10 +38,12 @@ Public Class DataWindowTests
                 Assert.StartsWith("Goal" & vbTab & "MINIMIZE", Clipboard.GetText())
                 Assert.Equal(11, Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None).Length)
 
-                Clipboard.SetText("1" & vbTab & "2")
+                Clipboard.SetText("5" & vbTab & "2" & vbCrLf & "10")
                 g.Select(2, 1)
+                Answer()
                 frm.mnuPasteGrid.PerformClick()
-                Assert.Equal({"1", "2", -99, 99}, {g(2, 1), g(2, 2), g(2, 3), g(3, 1)})
+                Assert.Empty(Messages)
+                Assert.Equal({"5", "2", -99, "10"}, {g(2, 1), g(2, 2), g(2, 3), g(3, 1)})
                 Clipboard.SetText("7" & vbTab & "8" & vbCrLf & "9")
                 g.Select(5, 1)
                 frm.mnuPasteGrid.PerformClick()
@@ -99,7 +101,7 @@ Public Class DataWindowTests
             {"There is a problem in evaluating the objective function.", Sub(f) f.grd(4, 1) = "var1+*"},
             {"Improper inequality in constraint(s).", Sub(f) f.grd(5, 1) = "var1>=1"},
             {"Equality constraint is not allowed.", Sub(f) f.grd(5, 1) = "var1=1"},
-            {"RHS of a constraint should be a numeric value.", Sub(f) f.grd(5, 1) = "var1>var2"}}
+            {"RHS of a constraint should be a numeric value.", Sub(f) f.grd(5, 1) = "var1+var2>"}}
         Run(Sub()
                 Dim main As FMain = MainWindow()
                 For Each b In breaks
