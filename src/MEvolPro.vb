@@ -44,7 +44,7 @@ Module MEvolPro
         Dim path As String
         Call SetDefaultOptions()
         frm_main = frm
-        path = Command()
+        path = Command().Trim(""""c)
         If path <> "" Then
             Dim fi As IO.FileInfo
             fi = New IO.FileInfo(path)

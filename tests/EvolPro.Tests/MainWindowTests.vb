@@ -27,19 +27,33 @@ Public Class MainWindowTests
             End Sub)
     End Sub
 
+    ''' <summary>Sets the arguments that Environment.GetCommandLineArgs, and so Command(), give.</summary>
+    <Runtime.InteropServices.DllImport("__Internal")>
+    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv() As String) As Integer
+    End Function
+
     <Fact>
     Public Sub ProjectNamedOnTheCommandLineOpens()
         Run(Sub()
-                Dim main As FMain = MainWindow()
-                Dim p As String = TempPath(".evolpro")
-                Dim frm As FGrid = NewData(main, 2, 0, "MINIMIZE")
+                Dim p As String = Path.Combine(Path.GetTempPath(), "a b", Guid.NewGuid().ToString("N") & ".evolpro")
+                Directory.CreateDirectory(Path.GetDirectoryName(p))
+                Dim frm As FGrid = NewData(MainWindow(), 2, 0, "MINIMIZE")
                 Answer(p)
                 frm.mnuSaveProjectAs.PerformClick()
-                Newest(main).Dispose()
-                Assert.Equal(p, GetLongName(p))
                 Assert.Equal("", GetLongName(p & ".none"))
-                main.GetProjectData(GetLongName(p))
-                Assert.Equal(p, Newest(main).Text)
+                Dim args() As String = Environment.GetCommandLineArgs()
+                Dim opened() As String = Nothing
+                Answer(New Action(Of Form)(Sub(f)
+                                               opened = f.MdiChildren.Select(Function(c) c.Text).ToArray()
+                                               f.Close()
+                                           End Sub))
+                mono_runtime_set_main_args(2, {args(0), p})
+                Try
+                    MEvolPro.Main()
+                Finally
+                    mono_runtime_set_main_args(args.Length, args)
+                End Try
+                Assert.Equal({p}, opened)
             End Sub)
     End Sub
 
