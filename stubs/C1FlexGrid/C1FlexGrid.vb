@@ -270,6 +270,9 @@ Namespace C1.Win.C1FlexGrid
         Public Sub PrintGrid(ByVal docName As String, ByVal flags As PrintGridFlags)
             Dim doc As PrintDocument = m_print.PrintDocument
             doc.DocumentName = docName
+            ' A fresh controller each time: the print dialog wraps the one it finds, and the
+            ' preview keeps one that a print dialog left.
+            doc.PrintController = New StandardPrintController
             If (flags And PrintGridFlags.ShowPreviewDialog) <> 0 Then
                 Using dlg As New PrintPreviewDialog
                     dlg.Document = doc

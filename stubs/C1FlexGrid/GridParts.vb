@@ -236,6 +236,12 @@ Namespace C1.Win.C1FlexGrid
             Dim area As Rectangle = e.MarginBounds
             Dim fit As Integer = Math.Max(1, area.Height \ m_grid.Rows.DefaultSize)
             Dim last As Integer = Math.Min(m_grid.Rows.Count - 1, m_nextRow + fit - 1)
+            ' Mono's printer graphics places text in points whatever the page unit, so a printed
+            ' page is drawn in points, scaled from hundredths of an inch; a preview draws as is.
+            If Not m_doc.PrintController.IsPreview Then
+                e.Graphics.PageUnit = GraphicsUnit.Point
+                e.Graphics.ScaleTransform(0.72F, 0.72F)
+            End If
             e.Graphics.TranslateTransform(area.Left, area.Top)
             m_grid.DrawCells(e.Graphics, m_nextRow, last, 0, False)
             e.Graphics.ResetTransform()

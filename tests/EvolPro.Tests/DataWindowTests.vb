@@ -119,25 +119,25 @@ Public Class DataWindowTests
         Run(Sub()
                 Dim frm As FGrid = NewData(MainWindow(), 2, 0, "MINIMIZE")
                 Dim shown As New List(Of String)
-                Dim pages As Integer = 0
+                Dim previews As New List(Of Boolean)
                 Dim confirm As New Action(Of Form)(Sub(f)
                                                        shown.Add(f.GetType().Name & " " & f.Text)
                                                        Dim until As Date = Now.AddSeconds(10)
-                                                       While TypeOf f Is PrintPreviewDialog AndAlso pages = 0 AndAlso Now < until
+                                                       While TypeOf f Is PrintPreviewDialog AndAlso previews.Count = 0 AndAlso Now < until
                                                            Application.DoEvents()
                                                        End While
                                                        Dim buttons = f.Controls.OfType(Of Button)
                                                        If buttons.Any() Then buttons.First(Function(b) b.Text = "OK" OrElse b.Text = "Print").PerformClick() Else f.Close()
                                                    End Sub)
                 Dim doc = frm.grd.PrintParameters.PrintDocument
-                AddHandler doc.PrintPage, Sub() pages += 1
+                AddHandler doc.PrintPage, Sub() previews.Add(doc.PrintController.IsPreview)
                 Answer(confirm, confirm, confirm)
                 frm.mnuPageSetup.PerformClick()
                 frm.mnuPrintPV.PerformClick()
-                Dim previewed As Integer = pages
                 frm.mnuPrint.PerformClick()
                 Assert.Equal({"DialogForm Page Setup", "PrintPreviewDialog ", "DialogForm Print"}, shown)
-                Assert.Equal({1, 2}, {previewed, pages})
+                ' One page shown in the preview, then one sent to the printer.
+                Assert.Equal({True, False}, previews)
             End Sub)
     End Sub
 End Class
