@@ -4,8 +4,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
 Public Class FGrid
     ''' <summary>
-    ''' Shared by every open data window. Indexes 0 to 10000 hold one objective value per iteration
-    ''' of the latest run.
+    ''' Shared by every open data window. Each run sizes it to its iteration count; each index holds
+    ''' one objective value per iteration of the latest run.
     ''' </summary>
     Public Shared obj(10000) As Single
     Dim db1, db2, db3, db4 As CellRange
@@ -113,20 +113,20 @@ Public Class FGrid
         For j = 0 To nn_dv - 1 : If Me.grd.Item(2, j + 1) = Me.grd.Item(3, j + 1) Then : vv(j) = Me.grd.Item(2, j + 1) : Else : Randomize() : vv(j) = Me.grd.Item(2, j + 1) + (Me.grd.Item(3, j + 1) - Me.grd.Item(2, j + 1)) * Rnd() : End If : Next
         For j = 0 To nn_dv - 2
             val_str = val_str + (Me.grd.Item(1, j + 1) & ",")
-            var_str = var_str + vv(j + 1).ToString & ","
+            var_str = var_str + vv(j).ToString(Globalization.CultureInfo.InvariantCulture) & ","
         Next
         val_str = val_str + Me.grd.Item(1, nn_dv)
-        var_str = var_str + vv(nn_dv - 1).ToString
+        var_str = var_str + vv(nn_dv - 1).ToString(Globalization.CultureInfo.InvariantCulture)
         ' A result of -999999 from EvaluateExpr is treated as a failed evaluation.
         ExprVal = MEvolPro.EvaluateExpr(Me.grd.Item(4, 1), val_str, var_str)
         If ExprVal = -999999 Then Return "There is a problem in evaluating the objective function." & ControlChars.CrLf & "Check the syntax of objective function or the data bounds."
         For j = 5 To nn_cn + 4
-            ' Splits on any single >, < or = character, so only a one-character operator leaves
-            ' exactly two parts. "x+y>=5" splits into "x+y", "" and "5" and is rejected as
-            ' improper.
-            vstr = CStr(Me.grd.Item(j, 1)).Split(New Char() {">"c, "<"c, "="c, "<"c, "="c, ">"c, "="c})
+            ' Splits on the operator, <=, >=, <, > or =, so one operator leaves exactly two parts.
+            ' "x+y>=5" splits into "x+y" and "5"; "x+y<>5" splits into three parts and is rejected
+            ' as improper.
+            vstr = CStr(Me.grd.Item(j, 1)).Split(New String() {"<=", ">=", "<", ">", "="}, StringSplitOptions.None)
             If vstr.Length <> 2 Then Return "Improper inequality in constraint(s)." & ControlChars.CrLf & "Check the syntax of constraints."
-            ' The operator is the character after the left side. For "2*a+b>10" it is ">".
+            ' The operator's first character follows the left side. For "2*a+b>10" it is ">".
             vnn = CStr(Me.grd.Item(j, 1)).Substring(vstr(0).Length, 1)
             If vnn.Trim = "=" Then Return "Equality constraint is not allowed." & ControlChars.CrLf & "Re-cast it using Abs function and appropriate tolerance."
             If MEvolPro.EvaluateExpr(vstr(0), val_str, var_str) = -999999 Then Return "There is a problem in evaluating a constraint." & ControlChars.CrLf & "Check the syntax of constraints."
@@ -237,9 +237,9 @@ Public Class FGrid
         rr = New ColBase
         For i As Integer = 1 To nn_cn
             vstr = Me.grd.Item(4 + i, 1)
-            ss1 = vstr.Split(New Char() {">"c, "<"c, "="c, "<"c, "="c, ">"c, "="c})
-            ' Constraint text must hold exactly one single-character operator here. IsGridDataOK
-            ' checks this before it calls this routine.
+            ss1 = vstr.Split(New String() {"<=", ">=", "<", ">", "="}, StringSplitOptions.None)
+            ' Constraint text must hold exactly one operator here. IsGridDataOK checks this before
+            ' it calls this routine.
             If ss1.Length <> 2 Then MsgBox("Problem with constraint(s) found. Check data.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly) : Exit Sub
             ss = vstr.Replace(ss1(0), "")
             st = ss.Replace(ss1(1), "")
@@ -491,9 +491,10 @@ Public Class FGrid
 
 
         Exit Sub
-' This handler does not set e.Cancel, so the edit goes ahead after the message.
+' The edit is cancelled after the message, so the value that failed stays out of the grid.
 grd_ValidateEdit_Err:
         MsgBox("An error occurred in the new data.", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+        e.Cancel = True
         Exit Sub
     End Sub
     Private Sub grd_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grd.AfterEdit
@@ -542,7 +543,7 @@ grd_ValidateEdit_Err:
         End If
     End Sub
     Private Sub SaveData(ByVal data_file As String)
-        Dim fs As FileStream = New FileStream(data_file, FileMode.OpenOrCreate, FileAccess.Write)
+        Dim fs As FileStream = New FileStream(data_file, FileMode.Create, FileAccess.Write)
         Dim formatter As New BinaryFormatter
         'First serialize to the filestream
         formatter.Serialize(fs, cp)
@@ -554,8 +555,8 @@ grd_ValidateEdit_Err:
     End Function
     Private Sub HandleEditor(ByVal ans1 As MsgBoxResult)
         If Me.grd.Editor.Text <> Me.grd.Item(Me.grd.Row, Me.grd.Col) Then
-            ' Only Cancel passes True to FinishEditing, which discards the pending text.
-            If ans1 = MsgBoxResult.Cancel Then : Me.grd.FinishEditing(True) : ElseIf ans1 = MsgBoxResult.Yes Then : Me.grd.FinishEditing() : Me.grd.Select(Me.grd.Row, Me.grd.Col) : ElseIf ans1 = MsgBoxResult.No Then : Me.grd.FinishEditing() : End If
+            ' No and Cancel pass True to FinishEditing, which discards the pending text.
+            If ans1 = MsgBoxResult.Cancel Then : Me.grd.FinishEditing(True) : ElseIf ans1 = MsgBoxResult.Yes Then : Me.grd.FinishEditing() : Me.grd.Select(Me.grd.Row, Me.grd.Col) : ElseIf ans1 = MsgBoxResult.No Then : Me.grd.FinishEditing(True) : End If
         End If
     End Sub
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
@@ -677,6 +678,7 @@ PasteErr:
         frm1.Label1.Text = "Initializing..." : frm1.Label2.Text = ""
         frm1.my_sender = Me
         frm1.Show()
+        ReDim FGrid.obj(MEvolPro.opt_max_nos_iter)
         '----------Begin iterative optimization
         For iter As Integer = 0 To MEvolPro.opt_max_nos_iter
             ' Keeps the progress window responsive so its suspend request can be seen between
@@ -697,9 +699,9 @@ PasteErr:
             Else
                 frm1.Label1.Text = "Iteration: " + iter.ToString
                 frm1.Label2.Text = "Last objective value: " + ModGenetic.cch(0).ChromObjVal.ToString
-                ' FGrid.obj holds indexes 0 to 10000, so this store needs opt_max_nos_iter to be
-                ' no greater than 10000. The value is taken before new offspring are made, so it
-                ' is the best value carried into this iteration.
+                ' FGrid.obj holds indexes 0 to opt_max_nos_iter for this run. The value is taken
+                ' before new offspring are made, so it is the best value carried into this
+                ' iteration.
                 FGrid.obj(iter) = ModGenetic.cch(0).ChromObjVal
                 frm1.Refresh()
                 ModGenetic.MakeNewOffsprings(frm1)
@@ -758,6 +760,7 @@ DoOptimization_Err:
         Next
         DefaultNonResults()
         PopulateGridAndData()
+        IsDirty = True
     End Sub
     Private Sub mnuDeleteConstr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteConstr.Click
         ' Constraint rows run from 5 to nn_cn + 4.
@@ -772,6 +775,7 @@ DoOptimization_Err:
         cp.CNS.Remove(rr - 5)
         DefaultNonResults()
         PopulateGridAndData()
+        IsDirty = True
     End Sub
     Private Sub mnuPageSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPageSetup.Click
         Dim psd As New PageSetupDialog

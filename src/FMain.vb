@@ -160,10 +160,10 @@ Flag:
 
             For j = 0 To xx3.Length - 2
                 mys2 += myGrid(1, j) & ","
-                mys1 += xval(j).ToString & ","
+                mys1 += xval(j).ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Next
             mys2 += myGrid(1, xx3.Length - 1)
-            mys1 += xval(xx3.Length - 1).ToString
+            mys1 += xval(xx3.Length - 1).ToString(Globalization.CultureInfo.InvariantCulture)
 
             ObjectValue = EvaluateExpr(CStr(myGrid(4, 0)), mys2, mys1)
 
@@ -179,7 +179,7 @@ Flag:
         For j = 5 To pp - 3
             cv = Nothing
 
-            cv = CStr(myGrid(j, 0)).Split(">"c, "<"c, "="c, "<"c, "="c, ">"c, "="c)
+            cv = CStr(myGrid(j, 0)).Split(New String() {"<=", ">=", "<", ">", "="}, StringSplitOptions.None)
 
             If cv.Length <> 2 Then
                 msgstr = "Improper inequality in constraint(s)." & vbCrLf & _
@@ -187,8 +187,8 @@ Flag:
                 Exit Sub
             End If
 
-            mys3 = CStr(myGrid(j, 0)).Replace(cv(0), "")
-            mys4 = mys3.Replace(cv(1), "")
+            mys3 = CStr(myGrid(j, 0)).Substring(cv(0).Length)
+            mys4 = mys3.Substring(0, mys3.Length - cv(1).Length)
 
             If mys4.Trim = "=" Then
                 msgstr = "Equality constraint is not allowed." & vbCrLf & _
@@ -305,6 +305,7 @@ Flag:
         Dim qty__input As CEvolPro
         fi = New FileStream(data_file, FileMode.Open, FileAccess.Read)
         MonObject = New BinaryFormatter
+        MonObject.Binder = New ProjectBinder
         qty__input = CType(MonObject.Deserialize(fi), CEvolPro)
         fi.Close()
 
@@ -318,9 +319,21 @@ Flag:
         myform.Show()
         Exit Sub
 Flag:
+        If Not fi Is Nothing Then fi.Close()
         If Not myform Is Nothing Then myform = Nothing
         MsgBox("Error opening the data.", MsgBoxStyle.Critical)
     End Sub
+
+    ''' <summary>Lets a project file name the project's own classes and the list inside them, and no other type.</summary>
+    Private Class ProjectBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each t As Type In New Type() {GetType(CEvolPro), GetType(ColBase), GetType(CBase), GetType(ColRes), GetType(CRes), GetType(ArrayList)}
+                If t.FullName = typeName AndAlso t.Assembly.GetName().Name = New System.Reflection.AssemblyName(assemblyName).Name Then Return t
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("Type not allowed in a project file: " & typeName)
+        End Function
+    End Class
 
     Public Sub ReadDataFile(ByVal myfile As String, ByRef mytext() As String)
         'this subroutine reads the myfile and generates an array of mytext

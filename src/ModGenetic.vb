@@ -93,18 +93,20 @@ fk_label:
                 vuara(iy) = chromx(iy).SinVal1
             Next
             For iy = 0 To cpp.DVS.Count - 2
-                svaltarr = svaltarr + vuara(iy).ToString() + ","
+                svaltarr = svaltarr + vuara(iy).ToString(Globalization.CultureInfo.InvariantCulture) + ","
             Next
-            svaltarr = svaltarr + vuara(cpp.DVS.Count - 1).ToString()
+            svaltarr = svaltarr + vuara(cpp.DVS.Count - 1).ToString(Globalization.CultureInfo.InvariantCulture)
             Dim isal As Integer, condx As String
             For qz = 0 To cpp.CNS.Count - 1
-                condx = (cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString())
+                condx = (cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString(Globalization.CultureInfo.InvariantCulture))
                 isal = EvaluateExpr(condx, gvar_str, svaltarr)
-                ' Here a result of 0 counts as a violated constraint.
-                If isal = 0 Then GoTo fk_label
+                ' Here a result of 0 counts as a violated constraint, and so does a failed
+                ' evaluation (-999999).
+                If isal = 0 Or isal = -999999 Then GoTo fk_label
             Next
             'obtain the objective function value
             cval = EvaluateExpr(cpp.ObjFun, gvar_str, svaltarr)
+            If cval = -999999 Then GoTo fk_label
             cch_off.Add(New CChrom(chromx, cval, 0))
         Next
     End Sub
@@ -151,19 +153,20 @@ loop_label1:
                     vuara(iy) = cpp.DVS(iy).SinVal1 + (cpp.DVS(iy).SinVal2 - cpp.DVS(iy).SinVal1) * Rnd()
                 Next
                 For iy = 0 To cpp.DVS.Count - 2
-                    svaltarr = svaltarr + vuara(iy).ToString() + ","
+                    svaltarr = svaltarr + vuara(iy).ToString(Globalization.CultureInfo.InvariantCulture) + ","
                 Next
-                svaltarr = svaltarr + vuara(cpp.DVS.Count - 1).ToString()
+                svaltarr = svaltarr + vuara(cpp.DVS.Count - 1).ToString(Globalization.CultureInfo.InvariantCulture)
                 Dim isal As Integer
                 Dim condn As String
                 For qz = 0 To cpp.CNS.Count - 1
-                    condn = cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString
+                    condn = cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString(Globalization.CultureInfo.InvariantCulture)
                     isal = EvaluateExpr(condn, gvar_str, svaltarr)
                     ' This restarts the draw without resetting temp, so temp counts failed
-                    ' attempts.
-                    If isal = 0 Then GoTo loop_label1
+                    ' attempts. A failed evaluation (-999999) counts as a violation too.
+                    If isal = 0 Or isal = -999999 Then GoTo loop_label1
                 Next
                 Val_CHR = EvaluateExpr(cpp.ObjFun, gvar_str, svaltarr)
+                If Val_CHR = -999999 Then GoTo loop_label1
                 chromx = New ColBase
                 For j = 0 To cpp.DVS.Count - 1
                     chromx.Add(New CBase("xx", vuara(j), 0, "xx", 0))

@@ -56,6 +56,7 @@ Public Class frmAbout
             key = Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFO)
             If Not key Is Nothing Then
                 SysInfoPath = CStr(key.GetValue(gREGVALSYSINFO, ""))
+                key.Close()
             End If
             ' An empty PATH value is handled like a missing key, so it also leads to the fallback.
             If SysInfoPath = "" Then
@@ -63,6 +64,7 @@ Public Class frmAbout
                 key = Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFOLOC)
                 If Not key Is Nothing Then
                     SysInfoPath = CStr(key.GetValue(gREGVALSYSINFOLOC, ""))
+                    key.Close()
                 End If
                 If SysInfoPath <> "" Then
                     ' Validate Existance Of Known 32 Bit File Version

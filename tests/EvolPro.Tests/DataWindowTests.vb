@@ -93,13 +93,13 @@ Public Class DataWindowTests
     <Fact>
     Public Sub CheckGridDataSaysOkOrNamesTheFirstProblem()
         Dim breaks As New Dictionary(Of String, Action(Of FGrid)) From {
-            {"The grid data format is OK.", Sub(f) f.grd(1, 1) = "var1"},
+            {"The grid data format is OK.", Sub(f) f.grd(5, 1) = "var1+var2>=1"},
             {"Numeric value is expected for bounds.", Sub(f) f.grd(2, 2) = "x"},
             {"Improper values for bounds.", Sub(f) f.grd(2, 2) = 200},
             {"Non-negative value is expected for Iterations Count.", Sub(f) f.grd(6, 1) = 0},
             {"Duplicate name found.", Sub(f) f.grd(1, 2) = "var1"},
             {"There is a problem in evaluating the objective function.", Sub(f) f.grd(4, 1) = "var1+*"},
-            {"Improper inequality in constraint(s).", Sub(f) f.grd(5, 1) = "var1>=1"},
+            {"Improper inequality in constraint(s).", Sub(f) f.grd(5, 1) = "var1<>1"},
             {"Equality constraint is not allowed.", Sub(f) f.grd(5, 1) = "var1=1"},
             {"RHS of a constraint should be a numeric value.", Sub(f) f.grd(5, 1) = "var1+var2>"}}
         Run(Sub()

@@ -74,12 +74,14 @@ Public Class MainWindowTests
     Public Sub DataImportOpensAWellFormedFile()
         Run(Sub()
                 Dim main As FMain = MainWindow()
-                Answer(Csv("maximize,", "a,b", "0,1", "10,5", "a*b,", "a+b<12,", "50,", "0.001,"))
-                main.mnuDataImport.PerformClick()
-                Dim frm As FGrid = Newest(main)
-                Assert.Equal("Unnamed_" & fcnt_data, frm.Text)
-                Assert.Equal({"MAXIMIZE", "a", "b", 0.0F, 5.0F, "a*b", "a+b<12", 50.0F, 0.001F},
-                             {frm.grd(0, 1), frm.grd(1, 1), frm.grd(1, 2), frm.grd(2, 1), frm.grd(3, 2), frm.grd(4, 1), frm.grd(5, 1), frm.grd(6, 1), frm.grd(7, 1)})
+                For Each constraint As String In {"a+b<12", "a+b<=12"}
+                    Answer(Csv("maximize,", "a,b", "0,1", "10,5", "a*b,", constraint & ",", "50,", "0.001,"))
+                    main.mnuDataImport.PerformClick()
+                    Dim frm As FGrid = Newest(main)
+                    Assert.Equal("Unnamed_" & fcnt_data, frm.Text)
+                    Assert.Equal({"MAXIMIZE", "a", "b", 0.0F, 5.0F, "a*b", constraint, 50.0F, 0.001F},
+                                 {frm.grd(0, 1), frm.grd(1, 1), frm.grd(1, 2), frm.grd(2, 1), frm.grd(3, 2), frm.grd(4, 1), frm.grd(5, 1), frm.grd(6, 1), frm.grd(7, 1)})
+                Next
             End Sub)
     End Sub
 
@@ -125,19 +127,42 @@ Public Class MainWindowTests
                 Answer(DialogResult.OK)
                 main.GetProjectData(Csv("not a project"))
                 Assert.Equal({"Error opening the data."}, Messages)
+                Dim other As String = TempPath(".evolpro")
+                Using fs As New FileStream(other, FileMode.Create)
+                    Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(fs, New Foreign)
+                End Using
+                Answer(DialogResult.OK)
+                main.GetProjectData(other)
+                Assert.Equal({"Error opening the data."}, Messages)
+                Assert.False(Foreign.Built)
                 Assert.Single(main.MdiChildren)
             End Sub)
     End Sub
+
+    ''' <summary>A type from outside the program, which records that a file made it.</summary>
+    <Serializable>
+    Private Class Foreign
+        Implements Runtime.Serialization.IDeserializationCallback
+        Public Shared Built As Boolean
+        Public Sub OnDeserialization(ByVal sender As Object) Implements Runtime.Serialization.IDeserializationCallback.OnDeserialization
+            Built = True
+        End Sub
+    End Class
 
     <Fact>
     Public Sub SaveOfUnnamedDataAsksForANameAndClosingAsksToSave()
         Run(Sub()
                 Dim main As FMain = MainWindow()
                 Dim p As String = TempPath(".evolpro")
-                Dim frm As FGrid = NewData(main, 2, 0, "MINIMIZE")
+                Dim frm As FGrid = NewData(main, 2, 1, "MINIMIZE")
                 Answer(p)
                 frm.mnuSaveProject.PerformClick()
                 Assert.True(File.Exists(p))
+                frm.grd.Select(5, 1)
+                Answer(DialogResult.Yes, DialogResult.Cancel)
+                frm.mnuDeleteConstr.PerformClick()
+                frm.Close()
+                Assert.Equal({"Delete constraint 1 from the project?", "Save the data?"}, Messages)
                 Assert.True(Edit(frm.grd, 2, 1, "1"))
                 Answer(DialogResult.Cancel)
                 frm.Close()

@@ -19,17 +19,26 @@ Public Class OptimizationTests
         Return frm.grd(frm.nn_cn + row, col)
     End Function
 
+    ''' <summary>Also where a comma separates decimals.</summary>
     <Fact>
     Public Sub RunEndsAtToleranceNearTheMinimum()
-        Run(Sub()
-                Dim frm As FGrid = Problem(MainWindow(), Nothing)
-                frm.mnuDoOptimization.PerformClick()
-                Assert.Equal("TOLERANCE", Result(frm, 10))
-                Assert.InRange(CSng(Result(frm, 8, 1)), 2.5F, 3.5F)
-                Assert.InRange(CSng(Result(frm, 8, 2)), -1.5F, -0.5F)
-                Assert.InRange(CSng(Result(frm, 9)), 0.0F, 0.25F)
-                Assert.True(frm_event.IsDisposed)
-            End Sub)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        For Each name As String In {culture.Name, "de-DE"}
+            Run(Sub()
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+                    Try
+                        Dim frm As FGrid = Problem(MainWindow(), Nothing)
+                        frm.mnuDoOptimization.PerformClick()
+                        Assert.Equal("TOLERANCE", Result(frm, 10))
+                        Assert.InRange(CSng(Result(frm, 8, 1)), 2.5F, 3.5F)
+                        Assert.InRange(CSng(Result(frm, 8, 2)), -1.5F, -0.5F)
+                        Assert.InRange(CSng(Result(frm, 9)), 0.0F, 0.25F)
+                        Assert.True(frm_event.IsDisposed)
+                    Finally
+                        Threading.Thread.CurrentThread.CurrentCulture = culture
+                    End Try
+                End Sub)
+        Next
     End Sub
 
     <Fact>
@@ -146,6 +155,14 @@ Public Class OptimizationTests
                 For Each c As CChrom In cch
                     Assert.True(c.Chrom(0).SinVal1 - c.Chrom(1).SinVal1 > 5)
                 Next
+                ' A constraint that cannot be evaluated is met by no candidate.
+                ModGenetic.cpp.CNS(0).StrVal1 = "x-z"
+                Dim fk As New FEvent With {.my_sender = NewData(MainWindow(), 2, 0, "MINIMIZE")}
+                fk.my_sender.DefaultNonResults()
+                Answer(DialogResult.No)
+                MakeInitPopAndEval(fk)
+                Assert.Contains("Try again?", Messages.Single())
+                Assert.Empty(cch)
             End Sub)
     End Sub
 End Class
