@@ -93,7 +93,8 @@ Public Class MainWindowTests
             {"should start with a character a-z", {"MINIMIZE,", "a,2b", "0,0", "1,1", "a+b,", "a<1,", "50,", "0.1,"}},
             {"Upper-bounds should be grater", {"MINIMIZE,", "a,b", "0,5", "1,1", "a+b,", "a<1,", "50,", "0.1,"}},
             {"Equality constraint is not allowed", {"MINIMIZE,", "a,b", "0,0", "1,1", "a+b,", "a=1,", "50,", "0.1,"}},
-            {"RHS of a constraint should be a numeric", {"MINIMIZE,", "a,b", "0,0", "1,1", "a+b,", "a>b,", "50,", "0.1,"}}}
+            {"RHS of a constraint should be a numeric", {"MINIMIZE,", "a,b", "0,0", "1,1", "a+b,", "a>b,", "50,", "0.1,"}},
+            {"RHS of a constraint should be a numeric value.", {"MINIMIZE,", "a,b", "0,0", "1,1", "a+b,", "a+b>,", "50,", "0.1,"}}}
         Run(Sub()
                 Dim main As FMain = MainWindow()
                 For Each c In cases
