@@ -26,7 +26,7 @@ Module ModGenetic
 
     Public Sub MakeNewOffsprings(ByVal fk As FEvent)
         Dim i As Integer, j As Integer, k As Integer
-        Dim cval As Single
+        Dim obj_val As Single
 
         ' make set of chromosomes selected for crossover (first 30% of chroms)
         Dim pm As Integer ' pool size for mating
@@ -57,15 +57,13 @@ fk_label:
                 Randomize()
                 ' CInt rounds, so the end positions 0 and pm-1 come up half as often as the inner
                 ' ones.
-                i = CInt(CSng(pm - 1) * Rnd())
+                i = CInt((pm - 1) * Rnd())
                 Randomize()
-                j = CInt(CSng(pm - 1) * Rnd())
+                j = CInt((pm - 1) * Rnd())
             Loop
             Dim cx1 As CChrom
             Dim cx2 As CChrom
             Dim chromx As ColBase
-            cx1 = New CChrom
-            cx2 = New CChrom
             chromx = New ColBase
             cx1 = cch_sel(i)
             cx2 = cch_sel(j)
@@ -86,35 +84,35 @@ fk_label:
                 chromx.Add(New CBase("xx", vx, 0, "xx", 0))
             Next
             'check for constraint violation
-            Dim svaltarr As String, vuara() As Single, iy As Integer, qz As Integer
-            svaltarr = ""
-            ReDim vuara(cpp.DVS.Count - 1)
+            Dim val_str As String, vals() As Single, iy As Integer, qz As Integer
+            val_str = ""
+            ReDim vals(cpp.DVS.Count - 1)
             For iy = 0 To cpp.DVS.Count - 1
-                vuara(iy) = chromx(iy).SinVal1
+                vals(iy) = chromx(iy).SinVal1
             Next
             For iy = 0 To cpp.DVS.Count - 2
-                svaltarr = svaltarr + vuara(iy).ToString(Globalization.CultureInfo.InvariantCulture) + ","
+                val_str = val_str + vals(iy).ToString(Globalization.CultureInfo.InvariantCulture) + ","
             Next
-            svaltarr = svaltarr + vuara(cpp.DVS.Count - 1).ToString(Globalization.CultureInfo.InvariantCulture)
-            Dim isal As Integer, condx As String
+            val_str = val_str + vals(cpp.DVS.Count - 1).ToString(Globalization.CultureInfo.InvariantCulture)
+            Dim cond_val As Integer, cond As String
             For qz = 0 To cpp.CNS.Count - 1
-                condx = (cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString(Globalization.CultureInfo.InvariantCulture))
-                isal = EvaluateExpr(condx, gvar_str, svaltarr)
+                cond = cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString(Globalization.CultureInfo.InvariantCulture)
+                cond_val = EvaluateExpr(cond, gvar_str, val_str)
                 ' Here a result of 0 counts as a violated constraint, and so does a failed
                 ' evaluation (-999999).
-                If isal = 0 Or isal = -999999 Then GoTo fk_label
+                If cond_val = 0 Or cond_val = -999999 Then GoTo fk_label
             Next
             'obtain the objective function value
-            cval = EvaluateExpr(cpp.ObjFun, gvar_str, svaltarr)
-            If cval = -999999 Then GoTo fk_label
-            cch_off.Add(New CChrom(chromx, cval, 0))
+            obj_val = EvaluateExpr(cpp.ObjFun, gvar_str, val_str)
+            If obj_val = -999999 Then GoTo fk_label
+            cch_off.Add(New CChrom(chromx, obj_val, 0))
         Next
     End Sub
 
     Public Sub MakeInitPopAndEval(ByVal fk As FEvent)
-        Dim i As Integer, j As Integer, temp As Integer
-        Dim Val_CHR As Single, progress As Single
-        Dim chromx As ColBase, couts As MsgBoxResult
+        Dim i As Integer, j As Integer, trials As Integer
+        Dim obj_val As Single, progress As Single
+        Dim chromx As ColBase, answer As MsgBoxResult
         '-------------------------------------------------------------------------------
         '                    create initial population 
         '-------------------------------------------------------------------------------
@@ -123,21 +121,21 @@ fk_label:
             progress = Math.Round(((i - 1) * 100) / MEvolPro.opt_nos_chrom, 0)
             fk.Label1.Text = "Initializing...  " + progress.ToString() + "% completed"
             'create and evaluate a random population
-            temp = 0
+            trials = 0
 loop_label1:
             Do While (True)
                 System.Windows.Forms.Application.DoEvents()
-                temp = temp + 1
+                trials = trials + 1
                 ' The prompt comes only while progress still shows 0%. Later chromosomes retry
                 ' without limit.
-                If temp = 2000 And progress = 0 Then
-                    couts = MsgBox("Maximum number of trials attempted to initialize population." + vbNewLine + "Feasiblity of solution subject to the bounds and constraints is suspected." + vbNewLine + "Try again?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo)
-                    If couts = MsgBoxResult.No Then
+                If trials = MAX_RPT_CNT And progress = 0 Then
+                    answer = MsgBox("Maximum number of trials attempted to initialize population." + vbNewLine + "Feasiblity of solution subject to the bounds and constraints is suspected." + vbNewLine + "Try again?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo)
+                    If answer = MsgBoxResult.No Then
                         fk.suspend_opt = True
                         Call fk.AbortWhileInit(False)
                         Exit Sub
                     Else
-                        temp = 0
+                        trials = 0
                     End If
                 End If
                 If fk.suspend_opt = True Then
@@ -145,33 +143,33 @@ loop_label1:
                     Exit Sub
                 End If
 
-                Dim svaltarr As String, vuara() As Single, iy As Integer, qz As Integer
-                svaltarr = ""
-                ReDim vuara(cpp.DVS.Count - 1)
+                Dim val_str As String, vals() As Single, iy As Integer, qz As Integer
+                val_str = ""
+                ReDim vals(cpp.DVS.Count - 1)
                 For iy = 0 To cpp.DVS.Count - 1
                     Randomize()
-                    vuara(iy) = cpp.DVS(iy).SinVal1 + (cpp.DVS(iy).SinVal2 - cpp.DVS(iy).SinVal1) * Rnd()
+                    vals(iy) = cpp.DVS(iy).SinVal1 + (cpp.DVS(iy).SinVal2 - cpp.DVS(iy).SinVal1) * Rnd()
                 Next
                 For iy = 0 To cpp.DVS.Count - 2
-                    svaltarr = svaltarr + vuara(iy).ToString(Globalization.CultureInfo.InvariantCulture) + ","
+                    val_str = val_str + vals(iy).ToString(Globalization.CultureInfo.InvariantCulture) + ","
                 Next
-                svaltarr = svaltarr + vuara(cpp.DVS.Count - 1).ToString(Globalization.CultureInfo.InvariantCulture)
-                Dim isal As Integer
-                Dim condn As String
+                val_str = val_str + vals(cpp.DVS.Count - 1).ToString(Globalization.CultureInfo.InvariantCulture)
+                Dim cond_val As Integer
+                Dim cond As String
                 For qz = 0 To cpp.CNS.Count - 1
-                    condn = cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString(Globalization.CultureInfo.InvariantCulture)
-                    isal = EvaluateExpr(condn, gvar_str, svaltarr)
-                    ' This restarts the draw without resetting temp, so temp counts failed
+                    cond = cpp.CNS(qz).StrVal1 + cpp.CNS(qz).StrVal2 + cpp.CNS(qz).SinVal1.ToString(Globalization.CultureInfo.InvariantCulture)
+                    cond_val = EvaluateExpr(cond, gvar_str, val_str)
+                    ' This restarts the draw without resetting trials, so trials counts failed
                     ' attempts. A failed evaluation (-999999) counts as a violation too.
-                    If isal = 0 Or isal = -999999 Then GoTo loop_label1
+                    If cond_val = 0 Or cond_val = -999999 Then GoTo loop_label1
                 Next
-                Val_CHR = EvaluateExpr(cpp.ObjFun, gvar_str, svaltarr)
-                If Val_CHR = -999999 Then GoTo loop_label1
+                obj_val = EvaluateExpr(cpp.ObjFun, gvar_str, val_str)
+                If obj_val = -999999 Then GoTo loop_label1
                 chromx = New ColBase
                 For j = 0 To cpp.DVS.Count - 1
-                    chromx.Add(New CBase("xx", vuara(j), 0, "xx", 0))
+                    chromx.Add(New CBase("xx", vals(j), 0, "xx", 0))
                 Next
-                cch.Add(New CChrom(chromx, Val_CHR, 0))
+                cch.Add(New CChrom(chromx, obj_val, 0))
                 Exit Do
             Loop
         Next
@@ -180,38 +178,36 @@ loop_label1:
     End Sub
 
     Public Sub SortChroms(ByRef ccx As ColChrom, ByVal objx As String)
-        Dim k As Integer, q As Integer, temp As Integer
-        Dim temp_1 As ColChrom, chromx As ColBase
-        Dim valuex As Single, valuex1 As Single
-        temp_1 = New ColChrom
+        Dim k As Integer, q As Integer, best As Integer
+        Dim sorted As ColChrom
+        Dim max_val As Single, min_val As Single
+        sorted = New ColChrom
         While (ccx.Count > 0)
-            valuex = Single.MinValue
-            valuex1 = Single.MaxValue
+            max_val = Single.MinValue
+            min_val = Single.MaxValue
             ' Scanning backwards with a strict comparison makes equal values keep their order. For
-            ' any other objx, temp stays 0 and the order is kept as is.
+            ' any other objx, best stays 0 and the order is kept as is.
             For k = ccx.Count - 1 To 0 Step -1
                 If objx = "MAXIMIZE" Then
-                    If ccx(k).ChromObjVal > valuex Then
-                        valuex = ccx(k).ChromObjVal
-                        temp = k
+                    If ccx(k).ChromObjVal > max_val Then
+                        max_val = ccx(k).ChromObjVal
+                        best = k
                     End If
                 End If
                 If objx = "MINIMIZE" Then
-                    If ccx(k).ChromObjVal < valuex1 Then
-                        valuex1 = ccx(k).ChromObjVal
-                        temp = k
+                    If ccx(k).ChromObjVal < min_val Then
+                        min_val = ccx(k).ChromObjVal
+                        best = k
                     End If
                 End If
             Next
-            chromx = New ColBase
-            chromx = ccx(temp).Chrom
-            temp_1.Add(New CChrom(chromx, ccx(temp).ChromObjVal, 0))
-            ccx.Remove(temp)
+            sorted.Add(New CChrom(ccx(best).Chrom, ccx(best).ChromObjVal, 0))
+            ccx.Remove(best)
         End While
-        For q = 0 To temp_1.Count - 1
+        For q = 0 To sorted.Count - 1
             ' Rank 0 is the best chromosome.
-            temp_1(q).ChromRank = q
+            sorted(q).ChromRank = q
         Next
-        ccx = temp_1
+        ccx = sorted
     End Sub
 End Module
