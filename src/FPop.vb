@@ -1,4 +1,3 @@
-Imports EvolPro.Mevolpro
 Public Class FPop
 
     Public Sub New()

@@ -1,7 +1,4 @@
-Imports System.Windows.Forms
 Imports info.lundin.Math
-Imports System.Collections
-Imports Microsoft.VisualBasic
 Module MEvolPro
     'Constants    
     Public Const MAX_NOS_ITER As Integer = 1000
@@ -97,20 +94,15 @@ Module MEvolPro
     ''' </summary>
     Public Function EvaluateExpr(ByVal str1 As String, ByVal var_str As String, ByVal val_str As String) As Single
         On Error GoTo err_punt
-        Dim var_table As Hashtable = New hashtable
-        Dim expression As String
         Dim var_name() = var_str.Split(",")
         Dim var_val() = val_str.Split(",")
         Dim i As Integer
         Dim ep As New ExpressionParser
         For i = 0 To var_name.Length - 1
-            var_table.Add(var_name(i), var_val(i))
             ep.Values.Add(var_name(i), var_val(i))
         Next
-        expression = str1
-
         'The values given enable to override default values for constants like PI
-        EvaluateExpr = CSng(ep.Parse(expression))
+        EvaluateExpr = CSng(ep.Parse(str1))
         Exit Function
 err_punt:
         EvaluateExpr = -999999
