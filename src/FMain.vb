@@ -20,7 +20,6 @@ Public Class FMain
     Private Sub mnuDataImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDataImport.Click
         On Error GoTo Flag
         Dim MyOpenFileDialog As New OpenFileDialog
-        Dim i As Integer
         Dim mmline() As String
         Dim mySTR As String
         Dim pp As Integer, cp_tmp As CEvolPro
@@ -67,15 +66,14 @@ Flag:
 
     Private Sub TestImportedData(ByVal mmline() As String, ByVal pp As Integer, ByRef msgstr As String, ByRef cp As CEvolPro)
         'this subroutine tests whether the data read from the file is appropriately formulated
-        Dim myobj As String
-        Dim xx2() As String, xx3() As String
+        Dim line_str As String
+        Dim row_fields() As String, first_row() As String
         Dim i As Integer, j As Integer
         Dim xval() As Single
-        Dim ObjectValue As Single
-        Dim ss As Integer
+        Dim expr_val As Single
         Dim cv() As String
-        Dim mys1 As String, mys2 As String
-        Dim mys3 As String, mys4 As String
+        Dim val_str As String, var_str As String
+        Dim op_rhs As String, op_str As String
         On Error GoTo Flag
         Dim myGrid As New C1.Win.C1FlexGrid.C1FlexGrid
 
@@ -93,17 +91,17 @@ Flag:
                 Exit Sub
         End Select
 
-        myobj = mmline(0)
-        xx3 = myobj.Split(","c)
+        line_str = mmline(0)
+        first_row = line_str.Split(","c)
         ' A constraint row is split into columns 0 to 2, which two variables alone do not give.
-        myGrid.Cols.Count = Math.Max(xx3.Length, 3)
+        myGrid.Cols.Count = Math.Max(first_row.Length, 3)
         myGrid.Rows.Count = pp
 
         For i = 0 To pp - 1
-            myobj = mmline(i)
-            xx2 = myobj.Split(","c)
-            For j = 0 To xx3.Length - 1
-                myGrid(i, j) = xx2(j)
+            line_str = mmline(i)
+            row_fields = line_str.Split(","c)
+            For j = 0 To first_row.Length - 1
+                myGrid(i, j) = row_fields(j)
             Next
         Next
 
@@ -113,13 +111,13 @@ Flag:
             Exit Sub
         End If
 
-        For j = 0 To xx3.Length - 1
+        For j = 0 To first_row.Length - 1
             If CStr(myGrid(1, j)).Trim = "" Then
                 msgstr = "Inappropriate decision variable name(s) found in the import file." & vbCrLf & _
                         "Requirement: Nmae should start with at least one alpha-numeric character. "
                 Exit Sub
             End If
-            Dim nascii As Integer = CInt(Asc(myGrid(1, j).Trim.Substring(0, 1)))
+            Dim nascii As Integer = Asc(myGrid(1, j).Trim.Substring(0, 1))
             If (nascii > 64 And nascii < 91) Or (nascii > 96 And nascii < 123) Then
             Else
                 msgstr = "Inappropriate names of decision variable found in the import file." & vbCrLf & _
@@ -128,7 +126,7 @@ Flag:
             End If
         Next
 
-        For j = 0 To xx3.Length - 1
+        For j = 0 To first_row.Length - 1
             If IsNumeric(myGrid(2, j)) Then
             Else
                 msgstr = "Numeric values are expected for lower-bounds."
@@ -146,10 +144,10 @@ Flag:
         Next
 
         For i = 1 To 3
-            mys1 = ""
-            mys2 = ""
-            ReDim xval(xx3.Length - 1)
-            For j = 0 To xx3.Length - 1
+            val_str = ""
+            var_str = ""
+            ReDim xval(first_row.Length - 1)
+            For j = 0 To first_row.Length - 1
                 If myGrid(2, j) = myGrid(3, j) Then
                     xval(j) = CSng(myGrid(2, j))
                 Else
@@ -158,16 +156,16 @@ Flag:
                 End If
             Next
 
-            For j = 0 To xx3.Length - 2
-                mys2 += myGrid(1, j) & ","
-                mys1 += xval(j).ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            For j = 0 To first_row.Length - 2
+                var_str += myGrid(1, j) & ","
+                val_str += xval(j).ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Next
-            mys2 += myGrid(1, xx3.Length - 1)
-            mys1 += xval(xx3.Length - 1).ToString(Globalization.CultureInfo.InvariantCulture)
+            var_str += myGrid(1, first_row.Length - 1)
+            val_str += xval(first_row.Length - 1).ToString(Globalization.CultureInfo.InvariantCulture)
 
-            ObjectValue = EvaluateExpr(CStr(myGrid(4, 0)), mys2, mys1)
+            expr_val = EvaluateExpr(CStr(myGrid(4, 0)), var_str, val_str)
 
-            If ObjectValue <> -999999 Then Exit For
+            If expr_val <> -999999 Then Exit For
             If i >= 3 Then
                 msgstr = "There is a problem in evaluating the objective function." & vbCrLf & _
                     "Check the syntax of objective function or the data bounds."
@@ -187,18 +185,18 @@ Flag:
                 Exit Sub
             End If
 
-            mys3 = CStr(myGrid(j, 0)).Substring(cv(0).Length)
-            mys4 = mys3.Substring(0, mys3.Length - cv(1).Length)
+            op_rhs = CStr(myGrid(j, 0)).Substring(cv(0).Length)
+            op_str = op_rhs.Substring(0, op_rhs.Length - cv(1).Length)
 
-            If mys4.Trim = "=" Then
+            If op_str.Trim = "=" Then
                 msgstr = "Equality constraint is not allowed." & vbCrLf & _
                     "Re-cast it using Abs function and appropriate tolerance."
                 Exit Sub
             End If
 
-            ObjectValue = EvaluateExpr(cv(0), mys2, mys1)
+            expr_val = EvaluateExpr(cv(0), var_str, val_str)
 
-            If ObjectValue = -999999 Then
+            If expr_val = -999999 Then
                 msgstr = "There is a problem in evaluating a constraint." & vbCrLf & _
                     "Check the syntax of constraints."
                 Exit Sub
@@ -212,7 +210,7 @@ Flag:
             End If
 
             myGrid(j, 0) = cv(0)
-            myGrid(j, 1) = mys4.Trim
+            myGrid(j, 1) = op_str.Trim
             myGrid(j, 2) = cv(1)
 
         Next
@@ -244,7 +242,7 @@ Flag:
         cp.Objective = CStr(myGrid(0, 0)).ToUpper
         cp.ObjFun = CStr(myGrid(4, 0))
 
-        For j = 0 To xx3.Length - 1
+        For j = 0 To first_row.Length - 1
             cp.DVS.Add(New CBase(CStr(myGrid(1, j)), CSng(myGrid(2, j)), 0, "xx", CSng(myGrid(3, j))))
         Next
 
@@ -257,7 +255,7 @@ Flag:
 
         Dim tcb As New ColBase
 
-        For i = 0 To xx3.Length - 1
+        For i = 0 To first_row.Length - 1
             tcb.Add(New CBase("xx", 9.99, 0, "xx", 0))
         Next
 
@@ -301,20 +299,19 @@ Flag:
         'this subroutine deserializes the data from the file indicated by data_file and opens it
         On Error GoTo Flag
         Dim fi As FileStream
-        Dim MonObject As BinaryFormatter
-        Dim qty__input As CEvolPro
+        Dim formatter As BinaryFormatter
+        Dim project As CEvolPro
         fi = New FileStream(data_file, FileMode.Open, FileAccess.Read)
-        MonObject = New BinaryFormatter
-        MonObject.Binder = New ProjectBinder
-        qty__input = CType(MonObject.Deserialize(fi), CEvolPro)
+        formatter = New BinaryFormatter
+        formatter.Binder = New ProjectBinder
+        project = CType(formatter.Deserialize(fi), CEvolPro)
         fi.Close()
 
         Dim myform As New FGrid
         myform.MdiParent = Me
         myform.Text = DirDisplyName(data_file)
         myform.file_name = data_file
-        myform.cp = New CEvolPro
-        myform.cp = qty__input
+        myform.cp = project
         myform.PopulateGridAndData()
         myform.Show()
         Exit Sub
