@@ -17,9 +17,6 @@ Public Class FGrid
     Public cp As New CEvolPro
     Public nn_dv, nn_cn As Integer
     Public obj_str As String
-    Dim nr2_val As Object
-    Dim grd_sp As Boolean
-    Dim empty_str As Boolean
     Public IsDirty As Boolean = False
     Public file_name As String
     Dim pgsetup() As Object
@@ -44,7 +41,6 @@ Public Class FGrid
         Dim i, j, r1, r2, c1, c2 As Integer
         Dim expr As String
         Dim ExprVal As Single
-        Dim jj, kk As Integer
         'Check the bounds of the decision variables---------------------------
         With nr1 : r1 = .r1 : r2 = .r2 : c1 = .c1 : c2 = .c2 : End With
         For i = r1 To r2
@@ -85,7 +81,7 @@ Public Class FGrid
         With anr1 : r1 = .r1 : r2 = .r2 : c1 = .c1 : c2 = .c2 : End With
         For i = r1 To r2
             For j = c1 To c2
-                If CStr(Me.grd.Item(i, j)).ToString.Length <= 0 Then
+                If CStr(Me.grd.Item(i, j)).Length <= 0 Then
                     Return "Valid name is expected."
                 End If
             Next
@@ -103,7 +99,6 @@ Public Class FGrid
         'Check the valid expression for objective function and constraints
         Dim vv() As Single
         Dim var_str, val_str, vstr(), vnn As String
-        Dim vc As Integer
         var_str = ""
         val_str = ""
         ReDim vv(nn_dv - 1)
@@ -112,13 +107,13 @@ Public Class FGrid
         ' 99 and Rnd() = 0.25 the sample is -49.5.
         For j = 0 To nn_dv - 1 : If Me.grd.Item(2, j + 1) = Me.grd.Item(3, j + 1) Then : vv(j) = Me.grd.Item(2, j + 1) : Else : Randomize() : vv(j) = Me.grd.Item(2, j + 1) + (Me.grd.Item(3, j + 1) - Me.grd.Item(2, j + 1)) * Rnd() : End If : Next
         For j = 0 To nn_dv - 2
-            val_str = val_str + (Me.grd.Item(1, j + 1) & ",")
-            var_str = var_str + vv(j).ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            var_str = var_str + (Me.grd.Item(1, j + 1) & ",")
+            val_str = val_str + vv(j).ToString(Globalization.CultureInfo.InvariantCulture) & ","
         Next
-        val_str = val_str + Me.grd.Item(1, nn_dv)
-        var_str = var_str + vv(nn_dv - 1).ToString(Globalization.CultureInfo.InvariantCulture)
+        var_str = var_str + Me.grd.Item(1, nn_dv)
+        val_str = val_str + vv(nn_dv - 1).ToString(Globalization.CultureInfo.InvariantCulture)
         ' A result of -999999 from EvaluateExpr is treated as a failed evaluation.
-        ExprVal = MEvolPro.EvaluateExpr(Me.grd.Item(4, 1), val_str, var_str)
+        ExprVal = MEvolPro.EvaluateExpr(Me.grd.Item(4, 1), var_str, val_str)
         If ExprVal = -999999 Then Return "There is a problem in evaluating the objective function." & ControlChars.CrLf & "Check the syntax of objective function or the data bounds."
         For j = 5 To nn_cn + 4
             ' Splits on the operator, <=, >=, <, > or =, so one operator leaves exactly two parts.
@@ -129,7 +124,7 @@ Public Class FGrid
             ' The operator's first character follows the left side. For "2*a+b>10" it is ">".
             vnn = CStr(Me.grd.Item(j, 1)).Substring(vstr(0).Length, 1)
             If vnn.Trim = "=" Then Return "Equality constraint is not allowed." & ControlChars.CrLf & "Re-cast it using Abs function and appropriate tolerance."
-            If MEvolPro.EvaluateExpr(vstr(0), val_str, var_str) = -999999 Then Return "There is a problem in evaluating a constraint." & ControlChars.CrLf & "Check the syntax of constraints."
+            If MEvolPro.EvaluateExpr(vstr(0), var_str, val_str) = -999999 Then Return "There is a problem in evaluating a constraint." & ControlChars.CrLf & "Check the syntax of constraints."
             If Not IsNumeric(vstr(1)) Then Return "RHS of a constraint should be a numeric value."
         Next
         'Now copy grid to object ------------------------
@@ -213,10 +208,10 @@ Public Class FGrid
         Dim cb As ColBase
         Dim rr As ColBase
         Dim oc1 As ColRes = New ColRes
-        Dim ss, st As String
+        Dim op_rhs, op_str As String
         Dim ss1() As String
         Dim vstr As String
-        If cp.RSS.Count <> 0 AndAlso cp.RSS.Count > 0 Then
+        If cp.RSS.Count > 0 Then
             For i As Integer = 0 To cp.RSS.Count - 1
                 oc1.Add(cp.RSS(i))
             Next
@@ -241,11 +236,11 @@ Public Class FGrid
             ' Constraint text must hold exactly one operator here. IsGridDataOK checks this before
             ' it calls this routine.
             If ss1.Length <> 2 Then MsgBox("Problem with constraint(s) found. Check data.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly) : Exit Sub
-            ss = vstr.Replace(ss1(0), "")
-            st = ss.Replace(ss1(1), "")
+            op_rhs = vstr.Replace(ss1(0), "")
+            op_str = op_rhs.Replace(ss1(1), "")
             ' A constraint is stored as left side in StrVal1, numeric right side in SinVal1 and
             ' operator in StrVal2. PopulateGridAndData joins them back in that order.
-            rr.Add(New CBase(ss1(0), CSng(ss1(1)), 0, st, 0))
+            rr.Add(New CBase(ss1(0), CSng(ss1(1)), 0, op_str, 0))
         Next
         cp.CNS = rr
         'Always add Options last
@@ -290,8 +285,8 @@ Public Class FGrid
             Me.grd.Item(4 + j, 1) = sexp
         Next
         '*************************Just so that I don't have to put it again and again
-        Me.grd.Item(nn_cn + 5, 1) = 1000
-        Me.grd.Item(nn_cn + 6, 1) = 0.00001F
+        Me.grd.Item(nn_cn + 5, 1) = MAX_NOS_ITER
+        Me.grd.Item(nn_cn + 6, 1) = TOLL_OBJ
         '************************************************************
         GridToObject()  'This is necessary, but make sure that the structure gets filled before this call
     End Sub
@@ -348,9 +343,9 @@ Public Class FGrid
     Private Sub mnuNewVariable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewVariable.Click
         ' The grid is checked first because IsGridDataOK rebuilds cp from the grid. Without that,
         ' pending grid changes would be lost when the grid is repopulated from cp below.
-        Dim xx As String = IsGridDataOK()
-        If xx <> "OK" Then
-            MsgBox("Cannot do this operation. " & xx, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
+        Dim check As String = IsGridDataOK()
+        If check <> "OK" Then
+            MsgBox("Cannot do this operation. " & check, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
             Exit Sub
         End If
         ' The shared counter keeps generated names distinct across repeated inserts: newvar1,
@@ -375,8 +370,8 @@ Public Class FGrid
     Private Sub mnuNewConstraint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewConstraint.Click
         ' Checked first for the same reason as a new variable: cp must match the grid before it is
         ' changed and the grid is repopulated.
-        Dim xx As String = IsGridDataOK()
-        If xx <> "OK" Then : MsgBox("Cannot do this operation. " & xx, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly) : Exit Sub : End If
+        Dim check As String = IsGridDataOK()
+        If check <> "OK" Then : MsgBox("Cannot do this operation. " & check, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly) : Exit Sub : End If
         Dim s_var As String = ""
         For i As Integer = 1 To nn_dv - 1 : s_var = s_var + "2.99*var" + CStr(i) + "+" : Next
         s_var = s_var + "2.99*var" + CStr(nn_dv)
@@ -512,16 +507,16 @@ grd_ValidateEdit_Err:
             Me.grd.Item(nn_cn + 9, 1) = 9999
         End If
         'Now do the gridcheck again
-        Dim xx As String = IsGridDataOK()
-        If xx = "OK" Then
+        Dim check As String = IsGridDataOK()
+        If check = "OK" Then
             PopulateGridAndData()
         Else
-            MsgBox(xx, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
+            MsgBox(check, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
         End If
     End Sub
     Private Sub mnuSaveProject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveProject.Click
-        Dim xx As String = IsGridDataOK()
-        If xx <> "OK" Then : MsgBox("Cannot save. " & xx, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly) : Exit Sub : End If
+        Dim check As String = IsGridDataOK()
+        If check <> "OK" Then : MsgBox("Cannot save. " & check, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly) : Exit Sub : End If
         ' A name beginning "Unnamed_" marks data never saved to a file. Substring(0, 8) throws
         ' when file_name is shorter than eight characters.
         If Me.file_name.Substring(0, 8) = "Unnamed_" Then
@@ -585,8 +580,8 @@ grd_ValidateEdit_Err:
         End If
     End Sub
     Private Sub mnuSaveProjectAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveProjectAs.Click
-        Dim xx As String = IsGridDataOK()
-        If xx <> "OK" Then : MsgBox("Cannot save. " & xx, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly) : Exit Sub : End If
+        Dim check As String = IsGridDataOK()
+        If check <> "OK" Then : MsgBox("Cannot save. " & check, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly) : Exit Sub : End If
         Dim [of] As New SaveFileDialog
         [of].Filter = "EVOLPRO files (*.evolpro)|*.evolpro"
         [of].FilterIndex = 1
@@ -631,9 +626,9 @@ grd_ValidateEdit_Err:
 
             Me.grd.Select(Me.grd.Row, Me.grd.Col, False)
             'Now do the grid check
-            Dim xx As String = IsGridDataOK()
+            Dim check As String = IsGridDataOK()
             ' A failed check only informs. The pasted text stays and the data is marked dirty.
-            If xx <> "OK" Then : MsgBox(xx, MsgBoxStyle.Information + MsgBoxStyle.OkOnly) : End If
+            If check <> "OK" Then : MsgBox(check, MsgBoxStyle.Information + MsgBoxStyle.OkOnly) : End If
             IsDirty = True
         End If
         Exit Sub
@@ -665,7 +660,7 @@ PasteErr:
         Dim i, j As Integer
         Dim cb As ColBase
         Dim rs As ColRes
-        Dim var_strs, gvar_str As String
+        Dim var_strs As String
         Dim obj1, obj2 As Single
         var_strs = Nothing
         For i = 0 To nn_dv - 2 : var_strs = var_strs + (Me.grd.Item(1, i + 1) & ",") : Next
@@ -860,7 +855,7 @@ DoOptimization_Err:
         frmpop.txtPop.Text = MEvolPro.opt_nos_chrom
         frmpop.ShowDialog()
     End Sub
-    Private Sub MenuFGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCGraph.Click
+    Private Sub MenuCGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCGraph.Click
         Dim frm As FGraph
         If MEvolPro.frm_Fgraph Is Nothing Then
             frm = My.Forms.FGraph
@@ -870,7 +865,6 @@ DoOptimization_Err:
             frm = MEvolPro.frm_Fgraph
             frm.Activate()
         End If
-        Dim fns As Integer = cp.RSS.Count
         ' The result count for the graph is set on the default FGraph instance.
         My.Forms.FGraph.rowcount = cp.RSS.Count
         frm.Show()
