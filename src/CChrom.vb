@@ -15,7 +15,6 @@ Public Class CChrom
     ''' mChrom is kept by reference, so later changes to that ColBase show in this candidate.
     ''' </summary>
     Public Sub New(ByVal mChrom As ColBase, ByVal mChromObjVal As Single, ByVal mChromRank As Integer)
-        Me.m_Chrom = New ColBase()
         Me.m_Chrom = mChrom
         Me.m_ChromObjVal = mChromObjVal
         Me.m_ChromRank = mChromRank
@@ -26,9 +25,6 @@ Public Class CChrom
             Return Me.m_Chrom
         End Get
         Set(ByVal Value As ColBase)
-            If Me.m_Chrom Is Nothing Then
-                Me.m_Chrom = New ColBase()
-            End If
             Me.m_Chrom = Value
         End Set
     End Property

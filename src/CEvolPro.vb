@@ -29,10 +29,6 @@
             Return Me.m_RSS
         End Get
         Set(ByVal Value As ColRes)
-            If Me.m_RSS Is Nothing Then
-                Me.m_RSS = New ColRes()
-            End If
-
             Me.m_RSS = Value
         End Set
     End Property
@@ -42,10 +38,6 @@
             Return Me.m_OPS
         End Get
         Set(ByVal Value As ColBase)
-            If Me.m_OPS Is Nothing Then
-                Me.m_OPS = New ColBase()
-            End If
-
             Me.m_OPS = Value
         End Set
     End Property
@@ -55,10 +47,6 @@
             Return Me.m_CNS
         End Get
         Set(ByVal Value As ColBase)
-            If Me.m_CNS Is Nothing Then
-                Me.m_CNS = New ColBase()
-            End If
-
             Me.m_CNS = Value
         End Set
     End Property
@@ -69,10 +57,6 @@
             Return Me.m_DVS
         End Get
         Set(ByVal Value As ColBase)
-            If Me.m_DVS Is Nothing Then
-                Me.m_DVS = New ColBase()
-            End If
-
             Me.m_DVS = Value
         End Set
     End Property

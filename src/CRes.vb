@@ -21,7 +21,6 @@ Option Strict On
     Public Sub New(ByVal mCntIter As Integer, ByVal mObjVal As Single, ByVal mResCode As String, ByVal mRDVS As ColBase)
         Me.m_cntIter = mCntIter
         Me.m_objVal = mObjVal
-        Me.m_RDVS = New ColBase()
         Me.m_RDVS = mRDVS
         Me.m_ResCode = mResCode
     End Sub
@@ -59,9 +58,6 @@ Option Strict On
             Return Me.m_RDVS
         End Get
         Set(ByVal Value As ColBase)
-            If Me.m_RDVS Is Nothing Then
-                Me.m_RDVS = New ColBase()
-            End If
             Me.m_RDVS = Value
         End Set
     End Property
