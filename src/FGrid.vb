@@ -119,7 +119,7 @@ Public Class FGrid
             ' Splits on the operator, <=, >=, <, > or =, so one operator leaves exactly two parts.
             ' "x+y>=5" splits into "x+y" and "5"; "x+y<>5" splits into three parts and is rejected
             ' as improper.
-            vstr = CStr(Me.grd.Item(j, 1)).Split(New String() {"<=", ">=", "<", ">", "="}, StringSplitOptions.None)
+            vstr = CStr(Me.grd.Item(j, 1)).Split(CONSTRAINT_OPS, StringSplitOptions.None)
             If vstr.Length <> 2 Then Return "Improper inequality in constraint(s)." & ControlChars.CrLf & "Check the syntax of constraints."
             ' The operator's first character follows the left side. For "2*a+b>10" it is ">".
             vnn = CStr(Me.grd.Item(j, 1)).Substring(vstr(0).Length, 1)
@@ -232,7 +232,7 @@ Public Class FGrid
         rr = New ColBase
         For i As Integer = 1 To nn_cn
             vstr = Me.grd.Item(4 + i, 1)
-            ss1 = vstr.Split(New String() {"<=", ">=", "<", ">", "="}, StringSplitOptions.None)
+            ss1 = vstr.Split(CONSTRAINT_OPS, StringSplitOptions.None)
             ' Constraint text must hold exactly one operator here. IsGridDataOK checks this before
             ' it calls this routine.
             If ss1.Length <> 2 Then MsgBox("Problem with constraint(s) found. Check data.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly) : Exit Sub

@@ -177,7 +177,7 @@ Flag:
         For j = 5 To pp - 3
             cv = Nothing
 
-            cv = CStr(myGrid(j, 0)).Split(New String() {"<=", ">=", "<", ">", "="}, StringSplitOptions.None)
+            cv = CStr(myGrid(j, 0)).Split(CONSTRAINT_OPS, StringSplitOptions.None)
 
             If cv.Length <> 2 Then
                 msgstr = "Improper inequality in constraint(s)." & vbCrLf & _

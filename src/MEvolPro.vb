@@ -5,6 +5,8 @@ Module MEvolPro
     Public Const TOLL_OBJ As Single = 0.00001
     Public Const NOS_CHROM As Integer = 200
     Public Const MAX_RPT_CNT As Integer = 2000
+    ' Constraint operators, the two-character ones first, so that splitting on them leaves the two sides.
+    Public ReadOnly CONSTRAINT_OPS() As String = {"<=", ">=", "<", ">", "="}
 
     Public frm_main As FMain
     Public frm_form1 As Form1
